@@ -1,0 +1,286 @@
+Option Explicit On
+Option Strict On
+
+Imports System
+Imports System.IO
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports System.ComponentModel
+Imports System.Drawing.Drawing2D
+Imports System.Drawing.Printing
+Imports Microsoft.VisualBasic
+Partial Public Class frmSignature
+    Inherits System.Windows.Forms.Form
+    Friend bSign As String
+    Dim g As Graphics
+    Dim dm As Boolean
+    Dim PosX As Integer
+    Dim PosY As Integer
+
+    Dim Image1 As Image
+    Dim pMove As Boolean
+
+    Public pValue(118, 93) As System.Byte
+
+#Region " Windows Form Designer generated code "
+
+    Private Sub frmSignature_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        g.Dispose()
+    End Sub
+
+    Private Sub frmSignature_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Dim ipValue As Integer
+        Dim jpValue As Integer
+
+        Dim pic As Image
+        Dim d As String
+        Dim f As String
+        Dim t As Integer
+
+
+        d = System.DateTime.Now.Year.ToString()
+        t = System.DateTime.Now.Month()
+        f = System.DateTime.Now.Day.ToString()
+
+        For ipValue = 0 To 118
+            For jpValue = 0 To 93
+                pValue(ipValue, jpValue) = CType(0, Byte)
+            Next
+        Next
+
+        Select Case t
+            Case 1
+                Label3.Text = "JAN "
+            Case 2
+                Label3.Text = "FEB "
+            Case 3
+                Label3.Text = "MAR "
+            Case 4
+                Label3.Text = "APR "
+            Case 5
+                Label3.Text = "MAY "
+            Case 6
+                Label3.Text = "JUN "
+            Case 7
+                Label3.Text = "JUL "
+            Case 8
+                Label3.Text = "AUG "
+            Case 9
+                Label3.Text = "SEP "
+            Case 10
+                Label3.Text = "OCT "
+            Case 11
+                Label3.Text = "NOV "
+            Case Else
+                Label3.Text = "DEC "
+        End Select
+
+        ' The day is not zero-padded, so the label reads like "OCT 7,2004".
+        Label3.Text += f + "," + d
+
+        bSign = "noSign"
+        pMove = False
+        dm = False
+
+
+        pic = New Bitmap(Common.PathFolder & "basepaper.bmp")
+
+        Init_PictureBox()
+    End Sub
+
+#End Region
+
+#Region " Local Form Variables "
+
+
+#End Region
+
+#Region " Local Form Procedures "
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+
+
+    Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
+
+        dm = True
+
+        PosX = e.X
+        PosY = e.Y
+
+        ' Marks a 3x3 block of grid cells around the point. A point on the grid edge or outside it
+        ' throws, and the Try then skips the rest of the block.
+        Try
+            pValue(PosX, PosY) = CType(1, Byte)
+            pValue((PosX + 1), PosY) = CType(1, Byte)
+            pValue((PosX - 1), PosY) = CType(1, Byte)
+            pValue(PosX, (PosY + 1)) = CType(1, Byte)
+            pValue(PosX, (PosY - 1)) = CType(1, Byte)
+
+            pValue((PosX + 1), (PosY + 1)) = CType(1, Byte)
+            pValue((PosX + 1), (PosY - 1)) = CType(1, Byte)
+
+            pValue((PosX - 1), (PosY + 1)) = CType(1, Byte)
+            pValue((PosX - 1), (PosY - 1)) = CType(1, Byte)
+
+        Catch ex As Exception
+            MsgBox("Error1" & PosX & PosY)
+        End Try
+
+    End Sub
+
+    Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
+        Dim ipValue As Short
+
+     
+        Dim p As Pen
+        p = New Pen(Color.Red)
+
+
+        If dm = False Then Exit Sub
+
+        pMove = True
+
+        g.DrawLine(p, PosX, PosY, e.X, e.Y)
+
+        ' The offset lines make the on-screen stroke wider than one pixel.
+        g.DrawLine(p, PosX + 1, PosY, e.X + 1, e.Y)
+        g.DrawLine(p, PosX + 1, PosY - 1, e.X + 1, e.Y - 1)
+
+        PictureBox1.Refresh()
+
+        ' Each of the 16 steps moves the point i/16 of the remaining way toward the cursor. From 0
+        ' toward 16 it lands on 0, 1, 3 and 5, so the marks bunch near the end.
+        Try
+            For ipValue = 0 To 15
+                ' The / operator gives a Double, and CType rounds it to the nearest Integer.
+                PosX = CType((((16 - ipValue) * PosX) + (ipValue * e.X)) / 16, Integer)
+                PosY = CType((((16 - ipValue) * PosY) + (ipValue * e.Y)) / 16, Integer)
+
+                pValue(PosX, PosY) = CType(1, Byte)
+                pValue((PosX + 1), PosY) = CType(1, Byte)
+                pValue((PosX - 1), PosY) = CType(1, Byte)
+                pValue(PosX, (PosY + 1)) = CType(1, Byte)
+                pValue(PosX, (PosY - 1)) = CType(1, Byte)
+
+                pValue((PosX + 1), (PosY + 1)) = CType(1, Byte)
+                pValue((PosX + 1), (PosY - 1)) = CType(1, Byte)
+
+                pValue((PosX - 1), (PosY + 1)) = CType(1, Byte)
+                pValue((PosX - 1), (PosY - 1)) = CType(1, Byte)
+
+            Next
+
+        Catch ex As Exception
+            MsgBox("Error2" & PosX & PosY)
+        End Try
+
+        PosX = e.X
+        PosY = e.Y
+
+    End Sub
+
+    Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
+        dm = False
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Init_PictureBox()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+
+
+        Dim ipValue As Integer
+        Dim jpValue As Integer
+        Dim dsignature As Integer
+
+
+        Dim fso As Object
+
+        Dim d As String
+        Dim t1 As String
+        Dim strt As String
+        Dim kx As Integer
+        Dim ky As Integer
+        Dim tNibble As Byte
+
+        Dim pdst(0 To 61) As Byte
+        Dim psrc(0 To 1503) As Byte
+        Dim pdst1(0 To 1503) As Byte
+
+
+        ' Saving does nothing until at least one stroke has been dragged.
+        If pMove = False Then Exit Sub
+
+        For ipValue = 0 To 1503
+            psrc(ipValue) = CType(0, Byte)
+        Next
+
+        For ipValue = 0 To 93
+            For jpValue = 0 To 127
+                If (jpValue < 119) Then
+                    kx = CType(jpValue Mod 8, Integer)
+                    ky = CType(jpValue \ 8, Integer)
+                    psrc(ky + (ipValue * 16)) += pValue(jpValue, ipValue) * CType(2 ^ (7 - kx), Byte)
+                End If
+            Next
+        Next
+
+        ' Bytes 0 to 13 are inverted so that signed cells become 0 bits. Byte 14 is forced to 254
+        ' whatever was drawn, and byte 15 stays 0 as row padding.
+        For ipValue = 0 To 93
+            For jpValue = 0 To 15
+                If (jpValue < 14) Then
+                    psrc((ipValue * 16) + jpValue) = CType(255 - psrc((ipValue * 16) + jpValue), Byte)
+                ElseIf (jpValue = 14) Then
+                    psrc((ipValue * 16) + jpValue) = 254
+                End If
+
+            Next
+        Next
+
+        For ipValue = 0 To 1503
+            ' BMP rows are stored bottom-up, so output row r takes grid row 93 - r. For example,
+            ' output byte 0 comes from psrc(1488).
+            dsignature = CType(((93 - (ipValue \ 16)) * 16) + (ipValue Mod 16), Integer)
+            pdst1(ipValue) = psrc(dsignature)
+        Next
+
+        ' The 62 bytes copied from signpaper.bmp are the 14-byte file header, the 40-byte info
+        ' header and a 2-entry palette, which is the layout of a 1-bit BMP.
+        Try
+            Dim fsrc As FileStream
+            fsrc = File.OpenRead(Common.PathFolder + "signpaper.bmp")
+            fsrc.Read(pdst, 0, 62)
+            fsrc.Close()
+
+            Dim fdst = System.IO.File.OpenWrite(Common.PathFolder + "signation.bmp")
+            fdst.Write(pdst, 0, 62)
+            fdst.Write(pdst1, 0, 1503)
+
+            fdst.Close()
+
+        Catch ex As Exception
+            MsgBox("Can not Open the File")
+        End Try
+
+        bSign = "Signed"
+        Debug.Write("Set Signed" & vbCrLf)
+
+        Me.Close()
+    End Sub
+    Private Sub Init_PictureBox()
+
+        Image1 = New Bitmap(Common.PathFolder & "signpaper.bmp")
+        PictureBox1.Image = Image1
+        PictureBox1.Refresh()
+
+        ' MouseMove draws through g, so g must follow the image that is currently shown.
+        g = Graphics.FromImage(PictureBox1.Image)
+    End Sub
+#End Region
+
+End Class
