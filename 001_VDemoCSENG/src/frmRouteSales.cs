@@ -5,7 +5,8 @@ namespace VDemo_CS_ENG {
   using System.Drawing;
   using System.Windows.Forms;
 
-  using Obbetia.PrinterLibNet;
+  using static Obbetia.PrinterLibNet;
+  using VDemo_VB_ENG;
 
 
   /// <summary>

@@ -1,0 +1,65 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using VDemo_VB_ENG;
+using Xunit;
+using static VDemo_CS_ENG.Driver;
+
+namespace VDemo_CS_ENG {
+  public class RouteSalesTests : IDisposable {
+    // The folder that frmRouteSales.cs reads, as the C# install lays it out.
+    public const string Home = "/Program Files/VDemo_CS_ENG/lib/";
+
+    public RouteSalesTests() {
+      Directory.CreateDirectory(Home);
+      // frmRouteSales.cs leaves its readers to the finalizer, which lets go of the files.
+      GC.Collect();
+      GC.WaitForPendingFinalizers();
+      foreach(string f in Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "lib"))) File.Copy(f, Home + Path.GetFileName(f), true);
+      Common.PathFolder = Home;
+    }
+
+    public void Dispose() { CloseAll(); }
+
+    // Picks the first customer and types 2 for the first product and 3 for the second.
+    internal static frmRouteSales Sell() {
+      var sales = new frmRouteSales();
+      sales.Show();
+      sales.ComboBox1.SelectedIndex = 0;
+      for(int row = 0; row < 2; row++) {
+        Pick(sales.ListView1, row);
+        sales.TextBox1.Text = (row + 2).ToString();
+        Raise(sales.TextBox1, "KeyDown", new KeyEventArgs(Keys.Enter));
+        Raise(sales.TextBox1, "LostFocus", EventArgs.Empty);
+      }
+      return sales;
+    }
+
+    [Fact]
+    public void ListsCustomersProductsAndTotal() {
+      var sales = new frmRouteSales();
+      sales.Show();
+      Assert.Equal(new[] { "Sample Co.", "Green Market", "Hill Hotel" }, sales.ComboBox1.Items.Cast<string>());
+      sales.ComboBox1.SelectedIndex = 0;
+      Assert.Equal(new[] { "A100|120|0", "B200|$35|0", "C300|80|0" }, Rows(sales.ListView1));
+      sales.Close();
+
+      sales = Sell();
+      Assert.Equal("$345.00", sales.Label8.Text);
+      Assert.Equal(new[] { "A100|120|2", "B200|$35|3", "C300|80|0" }, Rows(sales.ListView1));
+    }
+
+    [Fact]
+    public void ActivatingAProductOpensItsScreen() {
+      var sales = new frmRouteSales();
+      sales.Show();
+      sales.ComboBox1.SelectedIndex = 1;
+      Pick(sales.ListView1, 1);
+      sales.ListView1.Items[1].Focused = true;
+      Raise(sales.ListView1, "ItemActivate", EventArgs.Empty);
+      Assert.Equal("D400", Common.RouteSaleProduct.Label12.Text);
+      Assert.True(Common.RouteSaleProduct.Visible);
+    }
+  }
+}

@@ -1,0 +1,106 @@
+Imports System.IO
+
+Public Class ScreenTests
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub MenuButtonsOpenTheirScreens()
+        Dim menu As New frmMenu
+        menu.Show()
+        menu.Button1.PerformClick()
+        Assert.Single(Application.OpenForms.OfType(Of frmRouteSales)())
+        menu.Button2.PerformClick()
+        Assert.True(Common.meterReading.Visible)
+        menu.Button3.PerformClick()
+        Assert.Single(Application.OpenForms.OfType(Of frmEOS)())
+        menu.Button4.PerformClick()
+        Assert.True(menu.IsDisposed)
+    End Sub
+
+    ' Picks the first customer and types 2 for the first product and 3 for the second.
+    Friend Shared Function Sell() As frmRouteSales
+        Dim sales As New frmRouteSales
+        sales.Show()
+        sales.ComboBox1.SelectedIndex = 0
+        For Each row In {0, 1}
+            Pick(sales.ListView1, row)
+            sales.TextBox1.Text = CStr(row + 2)
+            Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
+            Raise(sales.TextBox1, "LostFocus", EventArgs.Empty)
+        Next
+        Return sales
+    End Function
+
+    <Fact>
+    Public Sub RouteSalesListsCustomersProductsAndTotal()
+        Dim sales As New frmRouteSales
+        sales.Show()
+        Assert.Equal({"Sample Co.", "Green Market", "Hill Hotel"}, sales.ComboBox1.Items.Cast(Of String)())
+        sales.ComboBox1.SelectedIndex = 0
+        Assert.Equal({"A100|120|0", "B200|$35|0", "C300|80|0"}, Rows(sales.ListView1))
+        sales.Close()
+
+        sales = Sell()
+        Assert.Equal("$345.00", sales.Label8.Text)
+        Assert.Equal({"A100|120|2", "B200|$35|3", "C300|80|0"}, Rows(sales.ListView1))
+    End Sub
+
+    <Fact>
+    Public Sub ActivatingAProductOpensItsScreen()
+        Dim sales As New frmRouteSales
+        sales.Show()
+        sales.ComboBox1.SelectedIndex = 1
+        Activate(sales.ListView1, 1)
+        Assert.Equal("D400", Common.RouteSaleProduct.Label12.Text)
+        Assert.True(Common.RouteSaleProduct.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub MeterReadingDetailShowsTheRowAndBackStoresTheReading()
+        File.WriteAllText(Common.PathFolder & "remarks.txt", "2004/10/07,Nobody at home" & vbCrLf)
+        Common.meterReading = New frmMeterReading
+        Common.meterReading.Show()
+        Assert.Equal("Sample Co.|1200||", Rows(Common.meterReading.ListView1)(0))
+
+        Dim shown As String = Nothing
+        WhenShown(Of frmMeterReadingDetail)(Sub(d)
+                                                shown = String.Join("|", d.Label3.Text, d.Label5.Text, d.Label7.Text, d.Label11.Text, d.Label14.Text)
+                                                d.TextBox1.Text = "1250"
+                                                d.ComboBox1.Text = "Nobody at home"
+                                                d.Button2.PerformClick()
+                                            End Sub)
+        Activate(Common.meterReading.ListView1, 0)
+        Assert.Equal("Sample Co.|12 Main Street|John|1200|45", shown)
+        Assert.Equal("Sample Co.|1200|1250|", Rows(Common.meterReading.ListView1)(0))
+
+        WhenShown(Of frmMeterReadingDetail)(Sub(d)
+                                                d.TextBox1.Text = "900"
+                                                d.ComboBox1.Text = "Gate locked"
+                                                d.Button2.PerformClick()
+                                            End Sub)
+        Activate(Common.meterReading.ListView1, 1)
+        Assert.Equal("Green Market|860|900|", Rows(Common.meterReading.ListView1)(1))
+        Assert.Equal({"2004/10/07,Nobody at home", "Gate locked"}, File.ReadAllLines(Common.PathFolder & "remarks.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub EOSListsPartsAndDetailShowsTheirOrders()
+        Dim eos As New frmEOS
+        eos.Show()
+        Assert.Equal({"P-1001|Drum Unit", "P-1002|Toner Black", "P-2001|Fuser Unit"}, Rows(eos.ListView1))
+
+        Dim shown As String() = Nothing
+        WhenShown(Of frmEOSDetail)(Sub(d)
+                                       shown = {d.Label4.Text, d.Label6.Text, d.Label10.Text, d.Label12.Text}.Concat(Rows(d.ListView1)).ToArray()
+                                       d.Button1.PerformClick()
+                                   End Sub)
+        Activate(eos.ListView1, 1)
+        Assert.Equal({"P-1002", "Toner Black", "Kanto Parts", "2.5",
+                      "1month|5|$12", "2month|3|$8", "3month|4|$10", "4month|6|$15", "5month|2|$5", "6month|7|$18"}, shown)
+    End Sub
+
+End Class
