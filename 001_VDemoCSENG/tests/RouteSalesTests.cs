@@ -61,5 +61,27 @@ namespace VDemo_CS_ENG {
       Assert.Equal("D400", Common.RouteSaleProduct.Label12.Text);
       Assert.True(Common.RouteSaleProduct.Visible);
     }
+
+    // Signs the sale on the Signature screen with one stroke, then presses SAVE or CANCEL.
+    internal static void Sign(frmRouteSales sales, bool save) {
+      WhenShown<frmSignature>(s => {
+        Raise(s.PictureBox1, "MouseDown", new MouseEventArgs(MouseButtons.Left, 1, 10, 20, 0));
+        for(int x = 14; x <= 60; x += 4) Raise(s.PictureBox1, "MouseMove", new MouseEventArgs(MouseButtons.Left, 0, x, 20, 0));
+        Raise(s.PictureBox1, "MouseUp", new MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0));
+        (save ? s.Button3 : s.Button1).PerformClick();
+      });
+      sales.Button1.PerformClick();
+    }
+
+    [Fact]
+    public void SignatureSetsTheSignedLabelAndReceiptIssue() {
+      var sales = Sell();
+      Sign(sales, true);
+      Assert.Equal("Signed", sales.Label9.Text);
+      Assert.True(sales.Button3.Enabled);
+      Sign(sales, false);
+      Assert.Equal("NoSigned", sales.Label9.Text);
+      Assert.False(sales.Button3.Enabled);
+    }
   }
 }

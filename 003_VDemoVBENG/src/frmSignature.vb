@@ -187,6 +187,7 @@ Partial Public Class frmSignature
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Array.Clear(pValue, 0, pValue.Length)
         Init_PictureBox()
     End Sub
 
@@ -274,7 +275,8 @@ Partial Public Class frmSignature
     End Sub
     Private Sub Init_PictureBox()
 
-        Image1 = New Bitmap(Common.PathFolder & "signpaper.bmp")
+        ' signpaper.bmp is a 1-bit (indexed) bitmap, which Graphics cannot draw on: draw on a copy.
+        Image1 = New Bitmap(New Bitmap(Common.PathFolder & "signpaper.bmp"))
         PictureBox1.Image = Image1
         PictureBox1.Refresh()
 
