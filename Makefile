@@ -3,14 +3,24 @@
 export MONO_IOMAP = all
 OUT = bin/Debug/net48
 XUNIT = $(shell dotnet nuget locals global-packages -l | sed 's/^[^/]*//')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-TESTS = 003_VDemoVBENG/tests/$(OUT)/VDemoVBENG.Tests.dll 001_VDemoCSENG/tests/$(OUT)/VDemoCSENG.Tests.dll
+TESTS = 002_Obbetia/tests/$(OUT)/PrinterLibNet.Tests.dll \
+  003_VDemoVBENG/tests/$(OUT)/VDemoVBENG.Tests.dll 001_VDemoCSENG/tests/$(OUT)/VDemoCSENG.Tests.dll
 CS_HOME = /Program Files/VDemo_CS_ENG
+STUBS = stubs/libPrinterLib.so
 
-build:
+build: $(STUBS)
 	dotnet build VDemo.slnx
 
+# The devices' drivers: small native stand-ins that Mono loads in their place.
+stubs/lib%.so: stubs/%.c
+	gcc -shared -fPIC -O2 -Wall -o $@ $<
+
 test: build
-	for t in $(TESTS); do mono $(XUNIT) $$t -parallel none || exit 1; done
+	for t in $(TESTS); do mono $(XUNIT) $$t -parallel none -noshadow || exit 1; done
+
+# PrinterLibNet's example; what it prints goes to PRINTERLIB_OUT, or to standard output.
+printer-example: build
+	mono 002_Obbetia/example/$(OUT)/PrinterLibNetExample.exe
 
 run-vb: build
 	cd 003_VDemoVBENG/src/$(OUT) && mono VDemo_VB_ENG.exe
@@ -18,10 +28,10 @@ run-vb: build
 # The C# program reads its files from \Program Files\VDemo_CS_ENG\lib\: install it there.
 install-cs: build
 	mkdir -p "$(CS_HOME)/lib"
-	cp 001_VDemoCSENG/src/$(OUT)/*.exe 001_VDemoCSENG/src/$(OUT)/*.dll "$(CS_HOME)/"
+	cp 001_VDemoCSENG/src/$(OUT)/*.exe 001_VDemoCSENG/src/$(OUT)/*.dll 001_VDemoCSENG/src/$(OUT)/*.so "$(CS_HOME)/"
 	cp 003_VDemoVBENG/src/lib/* "$(CS_HOME)/lib/"
 
 run-cs: install-cs
 	cd "$(CS_HOME)" && mono VDemo_CS_ENG.exe
 
-.PHONY: build test run-vb install-cs run-cs
+.PHONY: build test printer-example run-vb install-cs run-cs

@@ -83,5 +83,24 @@ namespace VDemo_CS_ENG {
       Assert.Equal("NoSigned", sales.Label9.Text);
       Assert.False(sales.Button3.Enabled);
     }
+
+    [Fact]
+    public void ReceiptIssuePrintsTheSaleAndTheSignature() {
+      string paperFile = Path.GetTempFileName();
+      Environment.SetEnvironmentVariable("PRINTERLIB_OUT", paperFile);
+      var sales = Sell();
+      Sign(sales, true);
+      sales.Button3.PerformClick();
+      string[] paper = File.ReadAllLines(paperFile);
+      File.Delete(paperFile);
+      Assert.Equal("      DORDARIO World Company", paper[1]);
+      Assert.Equal("Sample Co.", paper[7]);
+      Assert.Equal(new[] { "A100     120       2", "B200     $35       3", "C300     80       0" }, paper.Skip(11).Take(3));
+      Assert.Equal(" $345.00", paper[16]);
+      // The signature's rows follow its caption: the stroke's dots from x = 9 on rows 19 to 21.
+      int sign = Array.IndexOf(paper, "Signature") + 1;
+      Assert.Equal(9, paper[sign + 20].IndexOf('#'));
+      Assert.Equal("", paper[sign + 30]);
+    }
   }
 }

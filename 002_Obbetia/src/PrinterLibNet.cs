@@ -456,11 +456,12 @@ namespace Obbetia {
 
 
 			/// <summary>
-			/// The char[] is marshalled as a native buffer the driver fills in. Changing it to
-			/// string would stop the written data from coming back.
+			/// The char[] is marshalled as a native buffer the driver fills in, and [Out] copies
+			/// what it wrote back into the array. Changing it to string would stop the written
+			/// data from coming back.
 			/// </summary>
 			[DllImport("PrinterLib.dll")]
-			public static extern int PRNDecodeBarcode(ref int dwDataLen, char[] szBarcodeData);
+			public static extern int PRNDecodeBarcode(ref int dwDataLen, [Out] char[] szBarcodeData);
 
 		}
 	}

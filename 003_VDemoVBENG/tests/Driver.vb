@@ -22,13 +22,13 @@ Module Driver
         list.Items(index).Selected = True
     End Sub
 
-    ' Runs answer on the next shown screen of type T, from inside its modal loop; the screen is
-    ' closed afterwards if answer left it open.
-    Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T))
+    ' Runs answer on the next shown screen of type T (and of that class name, if given), from
+    ' inside its modal loop; the screen is closed afterwards if answer left it open.
+    Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal name As String = Nothing)
         Dim timer As New Timer()
         timer.Interval = 50
         AddHandler timer.Tick, Sub()
-                                   Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (name Is Nothing OrElse f.GetType().Name = name))
                                    If shown Is Nothing Then Return
                                    timer.Dispose()
                                    Try
