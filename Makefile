@@ -3,10 +3,10 @@
 export MONO_IOMAP = all
 OUT = bin/Debug/net48
 XUNIT = $(shell dotnet nuget locals global-packages -l | sed 's/^[^/]*//')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-TESTS = 002_Obbetia/tests/$(OUT)/PrinterLibNet.Tests.dll \
+TESTS = 002_Obbetia/tests/$(OUT)/PrinterLibNet.Tests.dll 004_Obbetia/tests/$(OUT)/MCReadLibNet.Tests.dll \
   003_VDemoVBENG/tests/$(OUT)/VDemoVBENG.Tests.dll 001_VDemoCSENG/tests/$(OUT)/VDemoCSENG.Tests.dll
 CS_HOME = /Program Files/VDemo_CS_ENG
-STUBS = stubs/libPrinterLib.so
+STUBS = stubs/libPrinterLib.so stubs/libMCReadLib.so
 
 build: $(STUBS)
 	dotnet build VDemo.slnx
@@ -22,6 +22,10 @@ test: build
 printer-example: build
 	mono 002_Obbetia/example/$(OUT)/PrinterLibNetExample.exe
 
+# MCReadLibNet's example reads the card file named by MCREADLIB_CARD.
+card-example: build
+	mono 004_Obbetia/example/$(OUT)/MCReadLibNetExample.exe
+
 run-vb: build
 	cd 003_VDemoVBENG/src/$(OUT) && mono VDemo_VB_ENG.exe
 
@@ -34,4 +38,4 @@ install-cs: build
 run-cs: install-cs
 	cd "$(CS_HOME)" && mono VDemo_CS_ENG.exe
 
-.PHONY: build test printer-example run-vb install-cs run-cs
+.PHONY: build test printer-example card-example run-vb install-cs run-cs
