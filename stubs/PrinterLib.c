@@ -118,7 +118,9 @@ int PRNTextOut(int dwLength, const char *szTextData) {
       paper("\n");
       in_line = 0;
     } else {
-      paper("%c", *c);
+      int run = (int)strcspn(c, "\x1b\r"); /* the plain text up to the next command or CR */
+      paper("%.*s", run, c);
+      c += run - 1;
       in_line = 1;
     }
   }
