@@ -301,7 +301,7 @@ namespace VDemo_CS_ENG {
     //***********************************************************************
     private void TextBox1_GotFocus(object sender, System.EventArgs e) {
       // すでに商品名が選択されている場合
-      if(ListView1.SelectedIndices.Count == 1) ListView1.FocusedItem.Focused = false;
+      if(ListView1.SelectedIndices.Count == 1) ListView1.SelectedItems[0].Focused = false;
       int Length = TextBox1.Text.Length;
       if(Length > 0) TextBox1.Select(0, Length);
     }

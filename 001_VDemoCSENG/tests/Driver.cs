@@ -18,12 +18,12 @@ namespace VDemo_CS_ENG {
       list.Items[index].Selected = true;
     }
 
-    // Runs answer on the next shown screen of type T, from inside its modal loop; the screen is
-    // closed afterwards if answer left it open.
-    public static void WhenShown<T>(Action<T> answer) where T : Form {
+    // Runs answer on the next shown screen of type T (and of that class name, if given), from
+    // inside its modal loop; the screen is closed afterwards if answer left it open.
+    public static void WhenShown<T>(Action<T> answer, string name = null) where T : Form {
       var timer = new Timer { Interval = 50 };
       timer.Tick += (s, e) => {
-        T shown = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible);
+        T shown = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && (name == null || f.GetType().Name == name));
         if(shown == null) return;
         timer.Dispose();
         try { answer(shown); }

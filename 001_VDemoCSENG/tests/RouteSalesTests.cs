@@ -51,6 +51,24 @@ namespace VDemo_CS_ENG {
     }
 
     [Fact]
+    public void QuantityBoxTakesTheFocusAgainAfterANonNumericQuantity() {
+      var sales = new frmRouteSales();
+      sales.Show();
+      sales.ComboBox1.SelectedIndex = 0;
+      Pick(sales.ListView1, 0);
+      sales.TextBox1.Text = "x";
+      bool warned = false;
+      WhenShown<Form>(m => warned = true, "MessageBoxForm");
+      Raise(sales.TextBox1, "KeyDown", new KeyEventArgs(Keys.Enter));
+      Assert.True(warned);
+      Raise(sales.TextBox1, "GotFocus", EventArgs.Empty);
+      sales.TextBox1.Text = "2";
+      Raise(sales.TextBox1, "KeyDown", new KeyEventArgs(Keys.Enter));
+      Raise(sales.TextBox1, "LostFocus", EventArgs.Empty);
+      Assert.Equal("$240.00", sales.Label8.Text);
+    }
+
+    [Fact]
     public void ActivatingAProductOpensItsScreen() {
       var sales = new frmRouteSales();
       sales.Show();

@@ -171,7 +171,7 @@ Public Class frmRouteSales
     Private Sub TextBox1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.GotFocus
 
         If ListView1.SelectedIndices.Count = 1 Then
-            ListView1.FocusedItem.Focused = False
+            ListView1.SelectedItems(0).Focused = False
         End If
 
         Dim dlen As Integer

@@ -50,6 +50,24 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub QuantityBoxTakesTheFocusAgainAfterANonNumericQuantity()
+        Dim sales As New frmRouteSales
+        sales.Show()
+        sales.ComboBox1.SelectedIndex = 0
+        Pick(sales.ListView1, 0)
+        sales.TextBox1.Text = "x"
+        Dim warned As Boolean = False
+        WhenShown(Of Form)(Sub(m) warned = True, "MessageBoxForm")
+        Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
+        Assert.True(warned)
+        Raise(sales.TextBox1, "GotFocus", EventArgs.Empty)
+        sales.TextBox1.Text = "2"
+        Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
+        Raise(sales.TextBox1, "LostFocus", EventArgs.Empty)
+        Assert.Equal("$240.00", sales.Label8.Text)
+    End Sub
+
+    <Fact>
     Public Sub ActivatingAProductOpensItsScreen()
         Dim sales As New frmRouteSales
         sales.Show()
