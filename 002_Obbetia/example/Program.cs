@@ -13,7 +13,7 @@ static class Program {
     Api.PRNBarcodeOut(0, 80, 0, 0, 0, 0, 8, "49123456");
     string data;
     int code = Api.PRNDecodeBarcode(out data);
-    Console.WriteLine("Decoded barcode: " + data.TrimEnd('\0') + " (code " + code + ")");
+    Console.WriteLine("Decoded barcode: " + data + " (code " + code + ")");
     Api.PRNClose();
   }
 }

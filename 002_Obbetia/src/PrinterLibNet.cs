@@ -35,8 +35,8 @@ namespace Obbetia {
 
 		/// <summary>
 		/// Public entry points. Each one forwards its arguments unchanged to the matching dllApi
-		/// import and turns any managed exception into a message box rather than letting it
-		/// propagate.
+		/// import and turns any managed exception into a message box and the code
+		/// Def.PRN_DRIVER_NOTEXIST rather than letting it propagate.
 		/// </summary>
 		public class Api
 		{
@@ -45,11 +45,9 @@ namespace Obbetia {
 			// PRNOpen
 			public static int PRNOpen()
 			{
-				// Every wrapper starts its result at 0, which equals Def.PRN_NORMAL. When the
-				// native call throws (for example a missing PrinterLib.dll or a missing entry
-				// point), the message box is shown and the method still returns 0. To the caller
-				// this looks like success. Checking the returned code cannot tell a thrown failure
-				// from a normal result.
+				// When the native call throws (for example a missing PrinterLib.dll or a missing
+				// entry point), every wrapper shows the message box and returns
+				// Def.PRN_DRIVER_NOTEXIST, so the caller does not take it for success.
 				int nRtn = 0;
 				try
 				{
@@ -60,6 +58,7 @@ namespace Obbetia {
 					// MessageBox.Show blocks until the user dismisses it. Calling these wrappers
 					// from a thread with no UI will therefore stop there on any exception.
 					MessageBox.Show(e.ToString(), "Info PRNOpen()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -76,6 +75,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info PRNClose()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -92,6 +92,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info PRNInitializePrinter()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -108,6 +109,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info PRNPrintScreen()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -124,6 +126,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info PRNPrintWindow()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -142,6 +145,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNTextOut()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -160,6 +164,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNImageOut()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -176,6 +181,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNBarcodeOut()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -192,6 +198,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNBMPOut()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -209,6 +216,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNCheckMarker()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -225,6 +233,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNGetStatus()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -241,6 +250,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNGetLastError()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -257,6 +267,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNSetPaperWidth()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -275,6 +286,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNGetPaperWidth()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -291,6 +303,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNSetPrinterProperty()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -309,6 +322,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNGetPrinterProperty()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -324,6 +338,7 @@ namespace Obbetia {
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info PRNResetDecoder()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
 
 				return nRtn;
@@ -341,17 +356,17 @@ namespace Obbetia {
 				try
 				{
 					// dwDataLen starts at 0 and is passed by ref so the native side can write the
-					// decoded length back. The caller never sees this value.
+					// decoded length back.
 					nRtn = dllApi.PRNDecodeBarcode(ref dwDataLen, pict);
 				}
 				catch (System.Exception e)
 				{
 					MessageBox.Show(e.ToString(), "Info dllApi.PRNDecodeBarcode()");
+					nRtn = Def.PRN_DRIVER_NOTEXIST;
 				}
-				// The text is built from the whole 256-char buffer, so any chars past the decoded
-				// data remain in the string as NUL padding. dwDataLen is never used to trim it. If
-				// the native call throws, the result is 256 NUL characters.
-				szBarcodeData = new string(pict);
+				// The text is the decoded dwDataLen chars of the buffer. If the native call throws,
+				// dwDataLen stays 0 and the result is empty.
+				szBarcodeData = new string(pict, 0, dwDataLen);
 
 				return nRtn;
 			}

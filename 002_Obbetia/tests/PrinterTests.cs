@@ -1,6 +1,8 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
 using Xunit;
 using static Obbetia.PrinterLibNet;
 
@@ -86,7 +88,7 @@ namespace Obbetia.Tests {
       Assert.Equal(Def.PRN_DECODE_ERROR, Api.PRNDecodeBarcode(out data));
       Assert.Equal(Def.PRN_NORMAL, Api.PRNBarcodeOut(4, 80, 0, 0, 0, 0, 5, "4912345"));
       Assert.Equal(Def.PRN_NORMAL, Api.PRNDecodeBarcode(out data));
-      Assert.Equal("49123", data.TrimEnd('\0'));
+      Assert.Equal("49123", data);
       Assert.Equal("[barcode 4: 49123]\n", Paper);
       Api.PRNResetDecoder();
       Assert.Equal(Def.PRN_DECODE_ERROR, Api.PRNDecodeBarcode(out data));
@@ -127,6 +129,25 @@ namespace Obbetia.Tests {
       Api.PRNInitializePrinter();
       Api.PRNGetPrinterProperty(ref p[0], ref p[1], ref p[2], ref p[3], ref p[4], ref p[5], ref p[6]);
       Assert.Equal(new int[7], p);
+    }
+
+    // PrinterLibNet loaded from a folder without the driver: each call shows the exception, then
+    // answers PRN_DRIVER_NOTEXIST, and no barcode is decoded.
+    [Fact]
+    public void WithoutTheDriverCallsFail() {
+      string dir = Directory.CreateDirectory(paperFile + ".nodriver").FullName;
+      File.Copy(typeof(Api).Assembly.Location, Path.Combine(dir, "PrinterLibNet.dll"));
+      Type api = Assembly.LoadFile(Path.Combine(dir, "PrinterLibNet.dll")).GetType(typeof(Api).FullName);
+      var answer = new Timer { Interval = 50 };
+      answer.Tick += (s, e) => { foreach(Form f in Application.OpenForms.Cast<Form>().ToList()) f.Close(); };
+      answer.Start();
+      var decoded = new object[1];
+      Assert.Equal(Def.PRN_DRIVER_NOTEXIST, api.GetMethod("PRNOpen").Invoke(null, null));
+      Assert.Equal(Def.PRN_DRIVER_NOTEXIST, api.GetMethod("PRNTextOut").Invoke(null, new object[] { 0, "lost" }));
+      Assert.Equal(Def.PRN_DRIVER_NOTEXIST, api.GetMethod("PRNDecodeBarcode").Invoke(null, decoded));
+      answer.Dispose();
+      Directory.Delete(dir, true);
+      Assert.Equal("", decoded[0]);
     }
 
     [Fact]
