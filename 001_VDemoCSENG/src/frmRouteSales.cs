@@ -219,9 +219,10 @@ namespace VDemo_CS_ENG {
                                           HorizontalAlignment.Left, true));
 
       // ComboBoxに登録名リストを設定
+      System.IO.StreamReader sr = null;
       try {
         // 登録名ファイルのオープン
-        System.IO.StreamReader sr = System.IO.File.OpenText("\\Program Files\\VDemo_CS_ENG\\lib\\CustomerListforRouteSales.txt");
+        sr = System.IO.File.OpenText("\\Program Files\\VDemo_CS_ENG\\lib\\CustomerListforRouteSales.txt");
         // １行読込み登録データに変換
         string buff;
         for(buff = sr.ReadLine(); buff != null; buff = sr.ReadLine()) {
@@ -238,6 +239,9 @@ namespace VDemo_CS_ENG {
               strCR + strCR +
               "Exception: " + er.Message);
       }
+      finally {
+        if(sr != null) sr.Close();
+      }
 
       TextBox1.Visible = false;
       Label9.Text = "NoSigned";
@@ -253,9 +257,10 @@ namespace VDemo_CS_ENG {
     // ListViewにデータをセット
     private void selectedIndexChanged() {
       // 商品名リストファイルからデータを取得し、ListViewにセット
+      System.IO.StreamReader sr = null;
       try {
         // 商品名リストファイルのオープン
-        System.IO.StreamReader sr = System.IO.File.OpenText("\\Program Files\\VDemo_CS_ENG\\lib\\ProductListforRouteSales.txt");
+        sr = System.IO.File.OpenText("\\Program Files\\VDemo_CS_ENG\\lib\\ProductListforRouteSales.txt");
         // １行読み込みListViewのデータに変換
         string buff;
         int index = 0; // ListViewIndex
@@ -273,6 +278,12 @@ namespace VDemo_CS_ENG {
             string price = buff.Substring(j + 1, buff.IndexOf(",", j + 1) - j - 1);
             string qty = "0";
             ListView1.Items.Add(new ListViewItem(new string[] { mhname, price, qty }));
+            // 満杯なら、倍の大きさに広げる
+            if(index == LvData.GetLength(0)) {
+              string[,] grown = new string[index * 2, 3];
+              Array.Copy(LvData, grown, LvData.Length);
+              LvData = grown;
+            }
             LvData[index, 0] = mhname;
             LvData[index, 1] = price;
             LvData[index, 2] = qty;
@@ -288,6 +299,9 @@ namespace VDemo_CS_ENG {
               strCR + strCR +
               "Exception: " + er.Message);
       }
+      finally {
+        if(sr != null) sr.Close();
+      }
     }
     //***********************************************************************
     private void ComboBox1_SelectedIndexChanged(object sender, System.EventArgs e) {
@@ -295,6 +309,9 @@ namespace VDemo_CS_ENG {
       Label8.Text = "$0.00";
       TextBox1.Text = "";
       TextBox1.Visible = false;
+      // 署名は顧客ごと：顧客が替われば、署名し直すまでレシートは発行できない
+      Button3.Enabled = false;
+      Label9.Text = "NoSigned";
 
       selectedIndexChanged();
     }
@@ -326,6 +343,9 @@ namespace VDemo_CS_ENG {
       for(int i = 0; i < st1.Length; i++) {
         if(!char.IsDigit(st1[i])) return false;
       }
+      // 数量はInt16に変換するので、収まらない数も不可
+      short qty;
+      if(!short.TryParse(st1, out qty)) return false;
 
       System.Diagnostics.Debug.Write("True" + strCR);
       return true;
@@ -341,7 +361,7 @@ namespace VDemo_CS_ENG {
       // ListView1に購入金額の合計を表示する
       int i = 0;
       TextBox1.Visible = false;
-      if(System.Convert.ToInt16(TextBox1.Text) > 0) {
+      if(System.Convert.ToInt16(TextBox1.Text) >= 0) {
         if(ListView1.Items[nIndex].SubItems.Count < 3) ListView1.Items[nIndex].SubItems.Add(TextBox1.Text);
         else ListView1.Items[nIndex].SubItems[2].Text = TextBox1.Text;
         int listnum = ListView1.Items.Count;

@@ -13,9 +13,6 @@ namespace VDemo_CS_ENG {
 
     public RouteSalesTests() {
       Directory.CreateDirectory(Home);
-      // frmRouteSales.cs leaves its readers to the finalizer, which lets go of the files.
-      GC.Collect();
-      GC.WaitForPendingFinalizers();
       foreach(string f in Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "lib"))) File.Copy(f, Home + Path.GetFileName(f), true);
       Common.PathFolder = Home;
     }
@@ -48,6 +45,34 @@ namespace VDemo_CS_ENG {
       sales = Sell();
       Assert.Equal("$345.00", sales.Label8.Text);
       Assert.Equal(new[] { "A100|120|2", "B200|$35|3", "C300|80|0" }, Rows(sales.ListView1));
+    }
+
+    [Fact]
+    public void ACustomerWithMoreThanFiveProductsGetsThemAll() {
+      File.AppendAllLines(Home + "ProductListforRouteSales.txt", "F600 G700 H800 J900 K100 L200".Split().Select(code => "8," + code + ",Tea,10,Hill Hotel"));
+      var sales = new frmRouteSales();
+      sales.Show();
+      sales.ComboBox1.SelectedIndex = 2;
+      Assert.Equal("B200 E500 F600 G700 H800 J900 K100 L200".Split(), sales.ListView1.Items.Cast<ListViewItem>().Select(i => i.Text));
+    }
+
+    [Fact]
+    public void QuantityPastInt16IsRefusedAndZeroTakesARowOut() {
+      var sales = Sell();
+      sales.ListView1.SelectedItems.Clear();
+      Pick(sales.ListView1, 0);
+      sales.TextBox1.Text = "40000";
+      bool warned = false;
+      WhenShown<Form>(m => warned = true, "MessageBoxForm");
+      Raise(sales.TextBox1, "KeyDown", new KeyEventArgs(Keys.Enter));
+      Assert.True(warned);
+      Raise(sales.TextBox1, "LostFocus", EventArgs.Empty);
+      Assert.Equal("$345.00", sales.Label8.Text);
+      sales.TextBox1.Text = "0";
+      Raise(sales.TextBox1, "KeyDown", new KeyEventArgs(Keys.Enter));
+      Raise(sales.TextBox1, "LostFocus", EventArgs.Empty);
+      Assert.Equal("$105.00", sales.Label8.Text);
+      Assert.Equal("A100|120|0", Rows(sales.ListView1)[0]);
     }
 
     [Fact]
@@ -98,6 +123,11 @@ namespace VDemo_CS_ENG {
       Assert.Equal("Signed", sales.Label9.Text);
       Assert.True(sales.Button3.Enabled);
       Sign(sales, false);
+      Assert.Equal("NoSigned", sales.Label9.Text);
+      Assert.False(sales.Button3.Enabled);
+      // Another customer must sign again before a receipt is issued.
+      Sign(sales, true);
+      sales.ComboBox1.SelectedIndex = 1;
       Assert.Equal("NoSigned", sales.Label9.Text);
       Assert.False(sales.Button3.Enabled);
     }
