@@ -68,7 +68,7 @@ namespace Obbetia.Tests {
       string file = paperFile + ".bmp";
       File.WriteAllBytes(file, Bmp("#  #", " ## "));
       Assert.Equal(Def.PRN_NORMAL, Api.PRNBMPOut(file.Replace('/', '\\')));
-      // Cut short, as frmSignature writes its signature: the missing dots (the top row) print blank.
+      // Cut short: the missing dots (the top row) print blank.
       File.WriteAllBytes(file, Bmp("#  #", " ## ").Take(62 + 4).ToArray());
       Assert.Equal(Def.PRN_NORMAL, Api.PRNBMPOut(file));
       File.Delete(file);

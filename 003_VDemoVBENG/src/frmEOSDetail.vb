@@ -52,10 +52,11 @@ Public Class frmEOSDetail
         Dim str1 As String
         Dim Cost As String
 
+        Dim Reader As StreamReader = Nothing
         Try
             'Read specified file for detail information(EOS.txt) 
 
-            Dim Reader As StreamReader = File.OpenText(Common.PathFolder & "EOS.txt")
+            Reader = File.OpenText(Common.PathFolder & "EOS.txt")
             str = Reader.ReadLine()
 
             ' The loop ends at end of file, or right after the first matching line because str is
@@ -201,6 +202,9 @@ Public Class frmEOSDetail
             ' error stay in the list.
             Exit Sub
         Finally
+            If Not (Reader Is Nothing) Then
+                Reader.Close()
+            End If
         End Try
     End Sub
 

@@ -17,8 +17,8 @@ Public Class frmMeterReadingDetail
             s = oRead.ReadLine
             Do Until s Is Nothing
                 strFindComma = s.IndexOf(",")
-                ' Lines written by Back have no comma, so IndexOf gives -1 and Substring(0) keeps
-                ' the whole line; dated lines keep only the text after the first comma.
+                ' Each line is "date,remark": only the text after the first comma is kept, so a
+                ' remark may hold commas. A line with no comma is kept whole.
                 Dim strNoDate As String = s.Substring(strFindComma + 1) ' ไม่เอาวันที่
                 If strNoDate <> "" Then
                     ComboBox1.Items.Add(strNoDate)
@@ -130,8 +130,9 @@ Public Class frmMeterReadingDetail
             oRead.Close()
             If bAddNewRemark = True Then
                 Dim oWrite As System.IO.StreamWriter = System.IO.File.AppendText(Common.PathFolder & "remarks.txt")
-                ' An empty remark is appended as a blank line, which Load skips.
-                oWrite.WriteLine(ComboBox1.Text)
+                ' The remark is dated like the others. An empty one leaves nothing after the comma,
+                ' which Load skips.
+                oWrite.WriteLine(Format(Date.Now, "yyyy/MM/dd") & "," & ComboBox1.Text)
 
                 oWrite.Close()
             End If

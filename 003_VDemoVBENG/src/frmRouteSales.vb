@@ -115,9 +115,10 @@ Public Class frmRouteSales
 
         ReDim strListView(5, 2)
 
+        Dim objReader As StreamReader = Nothing
         Try
             'Read Product List File
-            Dim objReader As StreamReader = File.OpenText(Common.PathFolder & "ProductListforRouteSales.txt")
+            objReader = File.OpenText(Common.PathFolder & "ProductListforRouteSales.txt")
             Dim objStrLine As String = objReader.ReadLine
 
             ListView1.Items.Clear()
@@ -136,6 +137,12 @@ Public Class frmRouteSales
                     Price = objStrLine.Substring(nIndex + 1, objStrLine.IndexOf(",", nIndex + 1) - nIndex - 1)
                     QTY = "0"
                     ListView1.Items.Add(New ListViewItem(New String() {Product_code, Price, QTY}))
+                    ' A full array is copied into one twice its size.
+                    If j > UBound(strListView, 1) Then
+                        Dim grown(j * 2, 2) As String
+                        Array.Copy(strListView, grown, strListView.Length)
+                        strListView = grown
+                    End If
                     strListView(j, 0) = Product_code
                     strListView(j, 1) = Price
                     strListView(j, 2) = QTY
@@ -152,6 +159,9 @@ Public Class frmRouteSales
             MsgBox("File could not be opened or read." & ControlChars.CrLf & "Please verify that the filename is correct, and that you have read permissions for the desired directory." _
                        & ControlChars.CrLf & ControlChars.CrLf & "Exception: " & objException.Message)
         Finally
+            If Not (objReader Is Nothing) Then
+                objReader.Close()
+            End If
         End Try
 
     End Sub
@@ -159,10 +169,12 @@ Public Class frmRouteSales
     ' ListView Processing with Combobox 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
 
-        ' Every row reloads with quantity 0, so the total and the input box are reset first.
+        ' Every row reloads with quantity 0, so the total and the input box are reset first. A
+        ' signature belongs to one customer: the next one must sign before a receipt is issued.
         Label8.Text = "$0.00"
         TextBox1.Text = ""
         TextBox1.Visible = False
+        Button3.Enabled = False
 
         Call selectedIndexChanged()
 
@@ -224,9 +236,8 @@ Public Class frmRouteSales
 
             TextBox1.Visible = False
 
-            ' A quantity of 0 is not written, so the row keeps its previous quantity and the total
-            ' is not recomputed.
-            If CInt(TextBox1.Text) > 0 Then
+            ' A quantity of 0 is written too, which takes the row out of the total.
+            If CInt(TextBox1.Text) >= 0 Then
 
                 If (ListView1.Items.Item(nIndex).SubItems.Count < 3) Then
                     ListView1.Items(nIndex).SubItems.Add(TextBox1.Text)

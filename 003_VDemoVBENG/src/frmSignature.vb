@@ -85,6 +85,7 @@ Partial Public Class frmSignature
 
 
         pic = New Bitmap(Common.PathFolder & "basepaper.bmp")
+        pic.Dispose()
 
         Init_PictureBox()
     End Sub
@@ -110,8 +111,9 @@ Partial Public Class frmSignature
         PosX = e.X
         PosY = e.Y
 
-        ' Marks a 3x3 block of grid cells around the point. A point on the grid edge or outside it
-        ' throws, and the Try then skips the rest of the block.
+        ' Marks a 3x3 block of grid cells around the point. A point whose block would leave the
+        ' grid is not marked.
+        If PosX < 1 OrElse PosX > 117 OrElse PosY < 1 OrElse PosY > 92 Then Exit Sub
         Try
             pValue(PosX, PosY) = CType(1, Byte)
             pValue((PosX + 1), PosY) = CType(1, Byte)
@@ -133,13 +135,15 @@ Partial Public Class frmSignature
 
     Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
         Dim ipValue As Short
+        Dim startX As Integer
+        Dim startY As Integer
 
      
         Dim p As Pen
-        p = New Pen(Color.Red)
 
 
         If dm = False Then Exit Sub
+        p = New Pen(Color.Red)
 
         pMove = True
 
@@ -148,16 +152,20 @@ Partial Public Class frmSignature
         ' The offset lines make the on-screen stroke wider than one pixel.
         g.DrawLine(p, PosX + 1, PosY, e.X + 1, e.Y)
         g.DrawLine(p, PosX + 1, PosY - 1, e.X + 1, e.Y - 1)
+        p.Dispose()
 
         PictureBox1.Refresh()
 
-        ' Each of the 16 steps moves the point i/16 of the remaining way toward the cursor. From 0
-        ' toward 16 it lands on 0, 1, 3 and 5, so the marks bunch near the end.
+        ' Step i of the 16 marks the point i/16 of the way from the last point to the cursor, so
+        ' the steps are even. A point whose 3x3 block would leave the grid is not marked.
+        startX = PosX
+        startY = PosY
         Try
             For ipValue = 0 To 15
                 ' The / operator gives a Double, and CType rounds it to the nearest Integer.
-                PosX = CType((((16 - ipValue) * PosX) + (ipValue * e.X)) / 16, Integer)
-                PosY = CType((((16 - ipValue) * PosY) + (ipValue * e.Y)) / 16, Integer)
+                PosX = CType((((16 - ipValue) * startX) + (ipValue * e.X)) / 16, Integer)
+                PosY = CType((((16 - ipValue) * startY) + (ipValue * e.Y)) / 16, Integer)
+                If PosX < 1 OrElse PosX > 117 OrElse PosY < 1 OrElse PosY > 92 Then Continue For
 
                 pValue(PosX, PosY) = CType(1, Byte)
                 pValue((PosX + 1), PosY) = CType(1, Byte)
@@ -188,6 +196,9 @@ Partial Public Class frmSignature
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Array.Clear(pValue, 0, pValue.Length)
+        pMove = False
+        g.Dispose()
+        Image1.Dispose()
         Init_PictureBox()
     End Sub
 
@@ -260,12 +271,13 @@ Partial Public Class frmSignature
 
             Dim fdst = System.IO.File.OpenWrite(Common.PathFolder + "signation.bmp")
             fdst.Write(pdst, 0, 62)
-            fdst.Write(pdst1, 0, 1503)
+            fdst.Write(pdst1, 0, 1504)
 
             fdst.Close()
 
         Catch ex As Exception
             MsgBox("Can not Open the File")
+            Exit Sub
         End Try
 
         bSign = "Signed"
@@ -276,7 +288,9 @@ Partial Public Class frmSignature
     Private Sub Init_PictureBox()
 
         ' signpaper.bmp is a 1-bit (indexed) bitmap, which Graphics cannot draw on: draw on a copy.
-        Image1 = New Bitmap(New Bitmap(Common.PathFolder & "signpaper.bmp"))
+        Dim paper As New Bitmap(Common.PathFolder & "signpaper.bmp")
+        Image1 = New Bitmap(paper)
+        paper.Dispose()
         PictureBox1.Image = Image1
         PictureBox1.Refresh()
 

@@ -23,8 +23,9 @@ Module Driver
     End Sub
 
     ' Runs answer on the next shown screen of type T (and of that class name, if given), from
-    ' inside its modal loop; the screen is closed afterwards if answer left it open.
-    Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal name As String = Nothing)
+    ' inside its modal loop; the screen is closed afterwards if answer left it open. Disposing the
+    ' timer that it returns stops the watch for a screen that did not come.
+    Function WhenShown(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal name As String = Nothing) As Timer
         Dim timer As New Timer()
         timer.Interval = 50
         AddHandler timer.Tick, Sub()
@@ -38,7 +39,8 @@ Module Driver
                                    End Try
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     Sub CloseAll()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()

@@ -47,6 +47,30 @@ Public Class ScreenTests
         sales = Sell()
         Assert.Equal("$345.00", sales.Label8.Text)
         Assert.Equal({"A100|120|2", "B200|$35|3", "C300|80|0"}, Rows(sales.ListView1))
+
+        ' A quantity of 0 takes the row out of the total.
+        sales.ListView1.SelectedItems.Clear()
+        Pick(sales.ListView1, 0)
+        sales.TextBox1.Text = "0"
+        Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
+        Raise(sales.TextBox1, "LostFocus", EventArgs.Empty)
+        Assert.Equal("$105.00", sales.Label8.Text)
+    End Sub
+
+    <Fact>
+    Public Sub RouteSalesListsMoreThanSixProductsOfACustomer()
+        Dim products As String = Common.PathFolder & "ProductListforRouteSales.txt"
+        Dim saved As String = File.ReadAllText(products)
+        File.AppendAllLines(products, "F600 G700 H800 J900 K100 L200".Split().Select(Function(code) "8," & code & ",Tea,10,Hill Hotel"))
+        Dim sales As New frmRouteSales
+        sales.Show()
+        Dim warned As Boolean = False
+        Dim warning As Timer = WhenShown(Of Form)(Sub(m) warned = True, "MessageBoxForm")
+        sales.ComboBox1.SelectedIndex = 2
+        warning.Dispose()
+        File.WriteAllText(products, saved)
+        Assert.False(warned)
+        Assert.Equal("B200 E500 F600 G700 H800 J900 K100 L200".Split(), sales.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
     End Sub
 
     <Fact>
@@ -102,7 +126,7 @@ Public Class ScreenTests
                                             End Sub)
         Activate(Common.meterReading.ListView1, 1)
         Assert.Equal("Green Market|860|900|", Rows(Common.meterReading.ListView1)(1))
-        Assert.Equal({"2004/10/07,Nobody at home", "Gate locked"}, File.ReadAllLines(Common.PathFolder & "remarks.txt"))
+        Assert.Equal({"2004/10/07,Nobody at home", Format(Date.Now, "yyyy/MM/dd") & ",Gate locked"}, File.ReadAllLines(Common.PathFolder & "remarks.txt"))
     End Sub
 
     <Fact>

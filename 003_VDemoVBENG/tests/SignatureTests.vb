@@ -14,10 +14,10 @@ Public Class SignatureTests
         CloseAll()
     End Sub
 
-    ' Drags the mouse over the signature from (x1, y) to (x2, y).
-    Friend Shared Sub Stroke(ByVal sign As frmSignature, ByVal x1 As Integer, ByVal x2 As Integer, ByVal y As Integer)
+    ' Drags the mouse over the signature from (x1, y) to (x2, y), moving step dots at a time.
+    Friend Shared Sub Stroke(ByVal sign As frmSignature, ByVal x1 As Integer, ByVal x2 As Integer, ByVal y As Integer, Optional ByVal [step] As Integer = 4)
         Raise(sign.PictureBox1, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, x1, y, 0))
-        For x = x1 + 4 To x2 Step 4
+        For x = x1 + [step] To x2 Step [step]
             Raise(sign.PictureBox1, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, x, y, 0))
         Next
         Raise(sign.PictureBox1, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y, 0))
@@ -52,11 +52,45 @@ Public Class SignatureTests
                                               End Sub)
         Assert.Equal("Signed", Common.Signature.bSign)
         Assert.True(sales.Button3.Enabled)
-        Dim header(61) As Byte
-        Array.Copy(File.ReadAllBytes(Common.PathFolder & "signpaper.bmp"), header, 62)
-        Assert.Equal(header, File.ReadAllBytes(SignFile).Take(62))
+        Dim paper As Byte() = File.ReadAllBytes(Common.PathFolder & "signpaper.bmp")
+        Assert.Equal(paper.Length, File.ReadAllBytes(SignFile).Length)
+        Assert.Equal(paper.Take(62), File.ReadAllBytes(SignFile).Take(62))
         Assert.True(Dark(10, 20) AndAlso Dark(35, 20) AndAlso Dark(55, 21))
         Assert.False(Dark(10, 40) OrElse Dark(80, 20))
+        ' The next customer must sign again before a receipt is issued.
+        sales.ComboBox1.SelectedIndex = 1
+        Assert.False(sales.Button3.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AFastDragAndADragFromTheEdgeAreMarkedWithoutGaps()
+        Dim warned As Boolean = False
+        Dim warning As Timer = WhenShown(Of Form)(Sub(m) warned = True, "MessageBoxForm")
+        SignSale(Sub(s)
+                     Stroke(s, 10, 58, 60, 48)
+                     Stroke(s, 20, 0, 30, -20)
+                     s.Button3.PerformClick()
+                 End Sub)
+        warning.Dispose()
+        Assert.False(warned)
+        Assert.All(Enumerable.Range(9, 48), Sub(x) Assert.True(Dark(x, 60)))
+        Assert.All(Enumerable.Range(0, 22), Sub(x) Assert.True(Dark(x, 30)))
+    End Sub
+
+    <Fact>
+    Public Sub ASaveThatCannotWriteLeavesTheFormOpenAndUnsigned()
+        Directory.CreateDirectory(SignFile)
+        Dim stillOpen As Boolean = False
+        Dim sales As frmRouteSales = SignSale(Sub(s)
+                                                  Stroke(s, 10, 60, 20)
+                                                  WhenShown(Of Form)(Sub(m) Return, "MessageBoxForm")
+                                                  s.Button3.PerformClick()
+                                                  stillOpen = s.Visible
+                                              End Sub)
+        Directory.Delete(SignFile)
+        Assert.True(stillOpen)
+        Assert.Equal("noSign", Common.Signature.bSign)
+        Assert.False(sales.Button3.Enabled)
     End Sub
 
     <Fact>
@@ -73,6 +107,14 @@ Public Class SignatureTests
     <Fact>
     Public Sub SaveWithoutStrokeWritesNothing()
         SignSale(Sub(s) s.Button3.PerformClick())
+        Assert.Equal("noSign", Common.Signature.bSign)
+        Assert.False(File.Exists(SignFile))
+        ' Nor after the strokes were cleared.
+        SignSale(Sub(s)
+                     Stroke(s, 10, 60, 20)
+                     s.Button2.PerformClick()
+                     s.Button3.PerformClick()
+                 End Sub)
         Assert.Equal("noSign", Common.Signature.bSign)
         Assert.False(File.Exists(SignFile))
     End Sub
