@@ -294,8 +294,9 @@ Public Class frmRouteSales
     Private Function Chk_TextBox(ByVal ChkText As String) As Boolean
 
         Dim i As Integer
+        Dim qty As Integer
 
-        ' An empty string returns True because the loop never runs; callers test the length first.
+        ' Callers test the length first: an empty string is no Integer and returns False.
         For i = 0 To ChkText.Length - 1
             ' check text box's each digit.
             If Not Char.IsNumber(ChkText.Chars(i)) Then
@@ -303,6 +304,8 @@ Public Class frmRouteSales
                 Return False
             End If
         Next i
+        ' The quantity is converted with CInt, so a number past an Integer is refused too.
+        If Not Integer.TryParse(ChkText, qty) Then Return False
         Debug.Write("True" & vbCrLf)
         Return True
     End Function

@@ -48,9 +48,14 @@ Public Class ScreenTests
         Assert.Equal("$345.00", sales.Label8.Text)
         Assert.Equal({"A100|120|2", "B200|$35|3", "C300|80|0"}, Rows(sales.ListView1))
 
-        ' A quantity of 0 takes the row out of the total.
+        ' A quantity past an Integer is refused, and one of 0 takes the row out of the total.
         sales.ListView1.SelectedItems.Clear()
         Pick(sales.ListView1, 0)
+        sales.TextBox1.Text = "99999999999"
+        WhenShown(Of Form)(Sub(m) Return, "MessageBoxForm")
+        Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
+        Raise(sales.TextBox1, "LostFocus", EventArgs.Empty)
+        Assert.Equal("$345.00", sales.Label8.Text)
         sales.TextBox1.Text = "0"
         Raise(sales.TextBox1, "KeyDown", New KeyEventArgs(Keys.Enter))
         Raise(sales.TextBox1, "LostFocus", EventArgs.Empty)
