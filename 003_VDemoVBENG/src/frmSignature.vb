@@ -45,7 +45,7 @@ Partial Public Class frmSignature
 
         For ipValue = 0 To 118
             For jpValue = 0 To 93
-                pValue(ipValue, jpValue) = CType(0, Byte)
+                pValue(ipValue, jpValue) = 0
             Next
         Next
 
@@ -115,17 +115,17 @@ Partial Public Class frmSignature
         ' grid is not marked.
         If PosX < 1 OrElse PosX > 117 OrElse PosY < 1 OrElse PosY > 92 Then Exit Sub
         Try
-            pValue(PosX, PosY) = CType(1, Byte)
-            pValue((PosX + 1), PosY) = CType(1, Byte)
-            pValue((PosX - 1), PosY) = CType(1, Byte)
-            pValue(PosX, (PosY + 1)) = CType(1, Byte)
-            pValue(PosX, (PosY - 1)) = CType(1, Byte)
+            pValue(PosX, PosY) = 1
+            pValue((PosX + 1), PosY) = 1
+            pValue((PosX - 1), PosY) = 1
+            pValue(PosX, (PosY + 1)) = 1
+            pValue(PosX, (PosY - 1)) = 1
 
-            pValue((PosX + 1), (PosY + 1)) = CType(1, Byte)
-            pValue((PosX + 1), (PosY - 1)) = CType(1, Byte)
+            pValue((PosX + 1), (PosY + 1)) = 1
+            pValue((PosX + 1), (PosY - 1)) = 1
 
-            pValue((PosX - 1), (PosY + 1)) = CType(1, Byte)
-            pValue((PosX - 1), (PosY - 1)) = CType(1, Byte)
+            pValue((PosX - 1), (PosY + 1)) = 1
+            pValue((PosX - 1), (PosY - 1)) = 1
 
         Catch ex As Exception
             MsgBox("Error1" & PosX & PosY)
@@ -167,17 +167,17 @@ Partial Public Class frmSignature
                 PosY = CType((((16 - ipValue) * startY) + (ipValue * e.Y)) / 16, Integer)
                 If PosX < 1 OrElse PosX > 117 OrElse PosY < 1 OrElse PosY > 92 Then Continue For
 
-                pValue(PosX, PosY) = CType(1, Byte)
-                pValue((PosX + 1), PosY) = CType(1, Byte)
-                pValue((PosX - 1), PosY) = CType(1, Byte)
-                pValue(PosX, (PosY + 1)) = CType(1, Byte)
-                pValue(PosX, (PosY - 1)) = CType(1, Byte)
+                pValue(PosX, PosY) = 1
+                pValue((PosX + 1), PosY) = 1
+                pValue((PosX - 1), PosY) = 1
+                pValue(PosX, (PosY + 1)) = 1
+                pValue(PosX, (PosY - 1)) = 1
 
-                pValue((PosX + 1), (PosY + 1)) = CType(1, Byte)
-                pValue((PosX + 1), (PosY - 1)) = CType(1, Byte)
+                pValue((PosX + 1), (PosY + 1)) = 1
+                pValue((PosX + 1), (PosY - 1)) = 1
 
-                pValue((PosX - 1), (PosY + 1)) = CType(1, Byte)
-                pValue((PosX - 1), (PosY - 1)) = CType(1, Byte)
+                pValue((PosX - 1), (PosY + 1)) = 1
+                pValue((PosX - 1), (PosY - 1)) = 1
 
             Next
 
@@ -210,14 +210,8 @@ Partial Public Class frmSignature
         Dim dsignature As Integer
 
 
-        Dim fso As Object
-
-        Dim d As String
-        Dim t1 As String
-        Dim strt As String
         Dim kx As Integer
         Dim ky As Integer
-        Dim tNibble As Byte
 
         Dim pdst(0 To 61) As Byte
         Dim psrc(0 To 1503) As Byte
@@ -228,14 +222,14 @@ Partial Public Class frmSignature
         If pMove = False Then Exit Sub
 
         For ipValue = 0 To 1503
-            psrc(ipValue) = CType(0, Byte)
+            psrc(ipValue) = 0
         Next
 
         For ipValue = 0 To 93
             For jpValue = 0 To 127
                 If (jpValue < 119) Then
-                    kx = CType(jpValue Mod 8, Integer)
-                    ky = CType(jpValue \ 8, Integer)
+                    kx = jpValue Mod 8
+                    ky = jpValue \ 8
                     psrc(ky + (ipValue * 16)) += pValue(jpValue, ipValue) * CType(2 ^ (7 - kx), Byte)
                 End If
             Next
@@ -257,7 +251,7 @@ Partial Public Class frmSignature
         For ipValue = 0 To 1503
             ' BMP rows are stored bottom-up, so output row r takes grid row 93 - r. For example,
             ' output byte 0 comes from psrc(1488).
-            dsignature = CType(((93 - (ipValue \ 16)) * 16) + (ipValue Mod 16), Integer)
+            dsignature = ((93 - (ipValue \ 16)) * 16) + (ipValue Mod 16)
             pdst1(ipValue) = psrc(dsignature)
         Next
 
