@@ -2,8 +2,8 @@ Imports Obbetia.PrinterLibNet
 
 Public Class frmMeterReadingDetail
     Dim Print As New Api
-    Dim strInputCharANK() As Char = {CChar(ChrW(27)), CChar("Y"), CChar(ChrW(1))}
-    Dim strCR() As Char = {CChar(ChrW(13))}
+    Dim strInputCharANK() As Char = {ChrW(27), "Y"c, ChrW(1)}
+    Dim strCR() As Char = {ControlChars.Cr}
     Private Sub frmMeterReadingDetail_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBox1.Text = ""
         ComboBox1.Text = ""
@@ -46,8 +46,8 @@ Public Class frmMeterReadingDetail
         Else
             Print.PRNOpen()
             Print.PRNTextOut(3, strInputCharANK)
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "O" & CType(ChrW(2), String)) '  Font 12 
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(2), String) & CType(ChrW(2), String)) ' Double Width 
+            Print.PRNTextOut(0, ChrW(27) & "O" & ChrW(2)) '  Font 12 
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(2) & ChrW(2)) ' Double Width 
             Print.PRNTextOut(0, "================================")
             Print.PRNTextOut(1, strCR)
 
@@ -57,16 +57,16 @@ Public Class frmMeterReadingDetail
             Print.PRNTextOut(0, "                                ")
             Print.PRNTextOut(1, strCR)
 
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "O" & CType(ChrW(0), String)) '  Font 10 
+            Print.PRNTextOut(0, ChrW(27) & "O" & ChrW(0)) '  Font 10 
             ' Returns to normal width after the double-width header.
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(0), String) & CType(ChrW(0), String))
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(0) & ChrW(0))
 
             Print.PRNTextOut(0, "Date & Time : " & Date.Now)
             Print.PRNTextOut(1, strCR)
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(2), String) & CType(ChrW(2), String)) ' Double Width 
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(2) & ChrW(2)) ' Double Width 
             Print.PRNTextOut(0, "Customer : " & Label3.Text)
             Print.PRNTextOut(1, strCR)
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(0), String) & CType(ChrW(0), String))
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(0) & ChrW(0))
             Print.PRNTextOut(0, "Address : " & Label5.Text)
             Print.PRNTextOut(1, strCR)
             Print.PRNTextOut(1, strCR)
@@ -75,7 +75,7 @@ Public Class frmMeterReadingDetail
             Print.PRNTextOut(0, "Prev.consumption : " & Label14.Text & "m3")
             Print.PRNTextOut(1, strCR)
 
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(1), String) & CType(ChrW(1), String)) ' 1/3
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(1) & ChrW(1)) ' 1/3
             Print.PRNTextOut(0, "Current Meter       : " & TextBox1.Text & "m3")
             Print.PRNTextOut(1, strCR)
             ' Consumption is new minus previous, e.g. 1250 - 1200 = 50 m3.
@@ -83,12 +83,12 @@ Public Class frmMeterReadingDetail
             Print.PRNTextOut(1, strCR)
             Print.PRNTextOut(0, "                      (@$3.00)")
             Print.PRNTextOut(1, strCR)
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(2), String) & CType(ChrW(2), String)) ' Double Width 
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(2) & ChrW(2)) ' Double Width 
             ' Charge is consumption times 3, e.g. 50 m3 gives $150.
             Print.PRNTextOut(0, "Payment  $" & ((Val(TextBox1.Text) - Val(Label11.Text)) * 3).ToString)
             Print.PRNTextOut(1, strCR)
             Print.PRNTextOut(1, strCR)
-            Print.PRNTextOut(0, CType(ChrW(27), String) & "S" & CType(ChrW(0), String) & CType(ChrW(0), String))
+            Print.PRNTextOut(0, ChrW(27) & "S" & ChrW(0) & ChrW(0))
 
             Print.PRNTextOut(0, "Remarks  : " & ComboBox1.Text)
             Print.PRNTextOut(1, strCR)
