@@ -196,7 +196,7 @@ namespace VDemo_CS_ENG {
     // プリンタ初期化文字
     private string strInputCharANK = ((char) (27)).ToString() + "Y" + ((char) 1).ToString();
     // 改行文字
-    private string strCR = "\r".ToString();
+    private string strCR = "\r";
     //***********************************************************************
     public frmRouteSales() {
       //
@@ -339,13 +339,12 @@ namespace VDemo_CS_ENG {
     }
     //***********************************************************************
     private bool Chk_TextBox(string ChkText) {
-      string st1 = ChkText;
-      for(int i = 0; i < st1.Length; i++) {
-        if(!char.IsDigit(st1[i])) return false;
+      for(int i = 0; i < ChkText.Length; i++) {
+        if(!char.IsDigit(ChkText[i])) return false;
       }
       // 数量はInt16に変換するので、収まらない数も不可
       short qty;
-      if(!short.TryParse(st1, out qty)) return false;
+      if(!short.TryParse(ChkText, out qty)) return false;
 
       System.Diagnostics.Debug.Write("True" + strCR);
       return true;
