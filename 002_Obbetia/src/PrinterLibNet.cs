@@ -352,12 +352,12 @@ namespace Obbetia {
 				// Fixed 256-char buffer handed to the native decoder. The wrapper passes no
 				// capacity value to the native call, so the decoder itself must stay within 256
 				// chars.
-				char[] pict = new char[256];
+				char[] buffer = new char[256];
 				try
 				{
 					// dwDataLen starts at 0 and is passed by ref so the native side can write the
 					// decoded length back.
-					nRtn = dllApi.PRNDecodeBarcode(ref dwDataLen, pict);
+					nRtn = dllApi.PRNDecodeBarcode(ref dwDataLen, buffer);
 				}
 				catch (System.Exception e)
 				{
@@ -366,7 +366,7 @@ namespace Obbetia {
 				}
 				// The text is the decoded dwDataLen chars of the buffer. If the native call throws,
 				// dwDataLen stays 0 and the result is empty.
-				szBarcodeData = new string(pict, 0, dwDataLen);
+				szBarcodeData = new string(buffer, 0, dwDataLen);
 
 				return nRtn;
 			}
