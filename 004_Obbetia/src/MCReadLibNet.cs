@@ -534,10 +534,10 @@ namespace Obbetia
 
                 // Each status starts at 0 so that a failed call leaves MCR_NO_DATA rather than an
                 // undefined value.
-                Int32 NewStatusJIS2 = new Int32();
-                Int32 NewStatusISO1 = new Int32();
-                Int32 NewStatusISO2 = new Int32();
-                Int32 NewStatusISO3 = new Int32();
+                Int32 NewStatusJIS2 = 0;
+                Int32 NewStatusISO1 = 0;
+                Int32 NewStatusISO2 = 0;
+                Int32 NewStatusISO3 = 0;
                 try
                 {
                     // Only MissingMethodException is caught here, unlike the other wrappers that
@@ -689,10 +689,10 @@ namespace Obbetia
                 byte[] ArrDataISO1 = new byte[(int)(Def.DATA_SISE.MCR_RAWSIZE)];
                 byte[] ArrDataISO2 = new byte[(int)(Def.DATA_SISE.MCR_RAWSIZE)];
                 byte[] ArrDataISO3 = new byte[(int)(Def.DATA_SISE.MCR_RAWSIZE)];
-                Int32 NewStatusJIS2 = new Int32();
-                Int32 NewStatusISO1 = new Int32();
-                Int32 NewStatusISO2 = new Int32();
-                Int32 NewStatusISO3 = new Int32();
+                Int32 NewStatusJIS2 = 0;
+                Int32 NewStatusISO1 = 0;
+                Int32 NewStatusISO2 = 0;
+                Int32 NewStatusISO3 = 0;
                 try
                 {
                     // Only MissingMethodException is caught here. Any other exception from the
