@@ -190,9 +190,6 @@ Public Class frmEOSDetail
                 End If
 
             End While
-            If Not (Reader Is Nothing) Then
-                Reader.Close()
-            End If
         Catch exc As Exception
             ' Let the user know what went wrong.
             MsgBox("File could not be opened or read." + ControlChars.CrLf + _

@@ -151,9 +151,6 @@ Public Class frmRouteSales
                 End If
                 objStrLine = objReader.ReadLine
             Loop
-            If Not (objReader Is Nothing) Then
-                objReader.Close()
-            End If
         Catch objException As Exception
             ' Error Message
             MsgBox("File could not be opened or read." & ControlChars.CrLf & "Please verify that the filename is correct, and that you have read permissions for the desired directory." _
